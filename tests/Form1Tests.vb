@@ -69,6 +69,19 @@ Public Class Form1Tests
         Return messages
     End Function
 
+    ''' <summary>Opens the service on a printer that a line of POS.Devices.txt registers as Unit2 with its paper empty (24).</summary>
+    Private Sub OpenPaperEmptyPrinter()
+        Dim settings = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "POS.Devices.txt")
+        Dim shipped = File.ReadAllText(settings)
+        File.AppendAllText(settings, "POSPrinter Unit2 24" & vbLf)
+        Try
+            form.Controls("txtPrinterLDN").Text = "Unit2"
+            Click("btnOpenService")
+        Finally
+            File.WriteAllText(settings, shipped)
+        End Try
+    End Sub
+
     Private Const StartState As String = "btnExit btnOpenService"
     Private Const OpenState As String = "btnAsynchronous btnCloseService btnOpenCashDrawer btnPrintBarcode btnPrintBitmap btnPrintNVLogo btnTransaction"
 
@@ -210,5 +223,20 @@ Public Class Form1Tests
         Assert.False(enabledWhileOpen)
         Assert.StartsWith("beep 1000 Hz 100 ms" & Environment.NewLine, beeps.ToString())
         Assert.True(Button("btnOpenCashDrawer").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Job11_PaperEmptyStatusDisablesThePrintButtonsDrawerAndExit()
+        OpenPaperEmptyPrinter()
+        Assert.Equal(OpenState, Enabled(form))
+        Application.DoEvents()
+        Assert.Equal("btnCloseService", Enabled(form))
+    End Sub
+
+    <Fact>
+    Public Sub Job12_APrintThePrinterRefusesIsReportedAndPrintsNothing()
+        OpenPaperEmptyPrinter()
+        Assert.Equal({"POS Printer can't use"}, Click("btnTransaction"))
+        Assert.False(File.Exists("POSPrinter.Unit2.txt"))
     End Sub
 End Class

@@ -9,9 +9,13 @@ Public Delegate Sub _IOPOSPOSPrinterEvents_ErrorEventEventHandler(ByVal ResultCo
 Public Class OPOSPOSPrinter
     Inherits OPOSControl
 
+    ''' <summary>Raised only for asynchronous output, which this stand-in does not do.</summary>
     Public Event OutputCompleteEvent As _IOPOSPOSPrinterEvents_OutputCompleteEventEventHandler
     Public Event StatusUpdateEvent As _IOPOSPOSPrinterEvents_StatusUpdateEventEventHandler
+    ''' <summary>Raised only for asynchronous output, which this stand-in does not do.</summary>
     Public Event ErrorEvent As _IOPOSPOSPrinterEvents_ErrorEventEventHandler
+
+    Private ReadOnly context As SynchronizationContext = SynchronizationContext.Current
 
     Private ReadOnly bitmaps As New Dictionary(Of Integer, Size)
     Private ReadOnly kept As New StringBuilder
@@ -26,8 +30,25 @@ Public Class OPOSPOSPrinter
     Public Property RecLetterQuality As Boolean
     Public Property BinaryConversion As Integer
 
+    ''' <summary>The status that the printer's line in POS.Devices.txt gives after its LDN; 0 where none does.</summary>
+    Private ReadOnly Property Status As Integer
+        Get
+            Return If(Registration.Length > 2, CInt(Registration(2)), 0)
+        End Get
+    End Property
+
+    ''' <summary>Reports the status, through the message loop of the thread that made the printer, as a device does once enabled.</summary>
+    Protected Overrides Sub OnEnable()
+        If Registration.Length > 2 Then
+            Dim data = Status
+            context.Post(Sub(state) RaiseEvent StatusUpdateEvent(data), Nothing)
+        End If
+    End Sub
+
+    ''' <summary>0 when the printer can print; 114 while its cover is open (11) or its paper empty (24).</summary>
     Private Function CanPrint() As Integer
-        Return CanUse()
+        If CanUse() <> 0 Then Return ResultCode
+        Return Answer(If(Status = 11 OrElse Status = 24, 114, 0))
     End Function
 
     ''' <summary>Puts the output on the paper, or keeps it while a transaction is open.</summary>
