@@ -121,10 +121,7 @@ Public Class OPOSPOSPrinter
     End Function
 
     Public Function PrintBitmap(ByVal Station As Integer, ByVal FileName As String, ByVal Width As Integer, ByVal Alignment As Integer) As Integer
-        If CanPrint() <> 0 Then Return ResultCode
-        Dim size = ImageSize(Function() Image.FromFile(FileName))
-        If size.IsEmpty Then Return Answer(106)
-        Return Print(BitmapLine(size) & vbLf)
+        Return PrintImage(Function() Image.FromFile(FileName))
     End Function
 
     ''' <summary>
@@ -132,8 +129,13 @@ Public Class OPOSPOSPrinter
     ''' is 2, else a character a byte. 106 where they are not an image.
     ''' </summary>
     Public Function PrintMemoryBitmap(ByVal Station As Integer, ByVal Data As String, ByVal Type As Integer, ByVal Width As Integer, ByVal Alignment As Integer) As Integer
+        Return PrintImage(Function() Image.FromStream(New MemoryStream(Decode(Data))))
+    End Function
+
+    ''' <summary>Prints the image that load gives; 106 where it gives none.</summary>
+    Private Function PrintImage(ByVal load As Func(Of Image)) As Integer
         If CanPrint() <> 0 Then Return ResultCode
-        Dim size = ImageSize(Function() Image.FromStream(New MemoryStream(Decode(Data))))
+        Dim size = ImageSize(load)
         If size.IsEmpty Then Return Answer(106)
         Return Print(BitmapLine(size) & vbLf)
     End Function
