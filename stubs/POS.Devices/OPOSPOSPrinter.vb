@@ -79,7 +79,10 @@ Public Class OPOSPOSPrinter
     Public Function PrintNormal(ByVal Station As Integer, ByVal Data As String) As Integer
         If CanPrint() <> 0 Then Return ResultCode
         Data = Regex.Replace(Data, ChrW(27) & "\|(\d+)B",
-            Function(m) If(bitmaps.ContainsKey(CInt(m.Groups(1).Value)), BitmapLine(bitmaps(CInt(m.Groups(1).Value))), m.Value))
+            Function(m)
+                Dim size As Size
+                Return If(bitmaps.TryGetValue(CInt(m.Groups(1).Value), size), BitmapLine(size), m.Value)
+            End Function)
         Return Print(Regex.Replace(Data, "[\x00-\x09\x0B\x0C\x0E-\x1F\x7F-\x9F]", Function(m) "<" & AscW(m.Value).ToString("X2") & ">"))
     End Function
 
