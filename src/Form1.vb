@@ -208,10 +208,9 @@ Public Class Form1
                 If _cashDrawer.ReleaseDevice <> 0 Then
                     _cashDrawer.Close()
                     MessageBox.Show("ReleaseDevice(CashDrawer) failed", "STOP", MessageBoxButtons.OK)
-                End If
 
                 'Close CashDrawer Device Service
-                If _cashDrawer.Close() <> 0 Then
+                ElseIf _cashDrawer.Close() <> 0 Then
                     MessageBox.Show("Close(CashDrawer) failed", "STOP", MessageBoxButtons.OK)
                 End If
 
@@ -237,10 +236,9 @@ Public Class Form1
                 If _printer.ReleaseDevice <> 0 Then
                     _printer.Close()
                     MessageBox.Show("ReleaseDevice(POSPrinter) failed", "STOP", MessageBoxButtons.OK)
-                End If
 
                 'Close POSPrinter Device Service
-                If _printer.Close() <> 0 Then
+                ElseIf _printer.Close() <> 0 Then
                     MessageBox.Show("Close(POSPrinter) failed", "STOP", MessageBoxButtons.OK)
                 End If
 
@@ -418,6 +416,7 @@ Public Class Form1
         _printer.TransactionPrint(2, 11)
 
         'Asynchronous Print
+        _printer.AsyncMode = True
         _printer.PrintNormal(2, strAsync)
 
         'Print Header
@@ -455,6 +454,9 @@ Public Class Form1
             MessageBox.Show("POS Printer can't use", "Asynchronous Print", MessageBoxButtons.OK)
             _printer.ClearOutput()
         End If
+
+        ' The other buttons print synchronously.
+        _printer.AsyncMode = False
     End Sub
 
     ''' <summary>
@@ -530,6 +532,7 @@ Public Class Form1
                 Dim converter As ImageConverter = New ImageConverter()
                 Dim img As Image = Image.FromFile(sFileName)
                 Dim bytes As Byte() = CType(converter.ConvertTo(img, GetType(Byte())), Byte())
+                img.Dispose()
                 Dim sb As New StringBuilder
 
                 ' Each byte becomes three characters, so a 10,000-byte image gives a

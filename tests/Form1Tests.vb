@@ -39,9 +39,10 @@ Public Class Form1Tests
 
     ''' <summary>
     ''' Clicks the button and answers each window it opens as a user would: a message box with OK,
-    ''' the file dialog with the file named, or with Cancel where none is. Returns the messages shown.
+    ''' the file dialog with the file named, or with Cancel where none is; with events, also those that
+    ''' the events posted by the click open. Returns the messages shown.
     ''' </summary>
-    Private Function Click(ByVal name As String, Optional ByVal chosenFile As String = Nothing) As List(Of String)
+    Private Function Click(ByVal name As String, Optional ByVal chosenFile As String = Nothing, Optional ByVal events As Boolean = False) As List(Of String)
         Dim messages As New List(Of String)
         Dim answered As New List(Of Form)
         Using timer As New Timer With {.Interval = 100}
@@ -65,6 +66,7 @@ Public Class Form1Tests
                 End Sub
             timer.Start()
             Button(name).PerformClick()
+            If events Then Application.DoEvents()
         End Using
         Return messages
     End Function
@@ -165,7 +167,7 @@ Public Class Form1Tests
         Click("btnOpenService")
         Click("btnPrintBitmap", image)
         File.Delete("POSPrinter.Unit1.txt")
-        Assert.Empty(Click("btnAsynchronous"))
+        Assert.Equal({"Complete printing 1"}, Click("btnAsynchronous", events:=True))
         Dim receipt = Paper()
         Assert.StartsWith("[bitmap 40x20 pixels]" & vbLf & vbLf & "<1B>|rATEL", receipt)
         Assert.Contains("Change                              $42.50", receipt)

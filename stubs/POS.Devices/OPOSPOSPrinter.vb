@@ -9,10 +9,10 @@ Public Delegate Sub _IOPOSPOSPrinterEvents_ErrorEventEventHandler(ByVal ResultCo
 Public Class OPOSPOSPrinter
     Inherits OPOSControl
 
-    ''' <summary>Raised only for asynchronous output, which this stand-in does not do.</summary>
+    ''' <summary>Raised, through the message loop, once output printed in AsyncMode is on the paper.</summary>
     Public Event OutputCompleteEvent As _IOPOSPOSPrinterEvents_OutputCompleteEventEventHandler
     Public Event StatusUpdateEvent As _IOPOSPOSPrinterEvents_StatusUpdateEventEventHandler
-    ''' <summary>Raised only for asynchronous output, which this stand-in does not do.</summary>
+    ''' <summary>Raised only for errors in asynchronous output; this stand-in finds each error when the print is called.</summary>
     Public Event ErrorEvent As _IOPOSPOSPrinterEvents_ErrorEventEventHandler
 
     Private ReadOnly context As SynchronizationContext = SynchronizationContext.Current
@@ -20,6 +20,7 @@ Public Class OPOSPOSPrinter
     Private ReadOnly bitmaps As New Dictionary(Of Integer, Size)
     Private ReadOnly kept As New StringBuilder
     Private inTransaction As Boolean
+    Private outputID As Integer
 
     Public Sub New()
         MyBase.New("POSPrinter", ".txt")
@@ -29,6 +30,7 @@ Public Class OPOSPOSPrinter
     Public ReadOnly Property RecLineWidth As Integer = 512
     Public Property RecLetterQuality As Boolean
     Public Property BinaryConversion As Integer
+    Public Property AsyncMode As Boolean
 
     ''' <summary>The status that the printer's line in POS.Devices.txt gives after its LDN; 0 where none does.</summary>
     Private ReadOnly Property Status As Integer
@@ -51,12 +53,17 @@ Public Class OPOSPOSPrinter
         Return Answer(If(Status = 11 OrElse Status = 24, 114, 0))
     End Function
 
-    ''' <summary>Puts the output on the paper, or keeps it while a transaction is open.</summary>
+    ''' <summary>Puts the output on the paper, or keeps it while a transaction is open; in AsyncMode reports it complete.</summary>
     Private Function Print(ByVal output As String) As Integer
         If inTransaction Then
             kept.Append(output)
         Else
             File.AppendAllText(DeviceFile, output)
+            If AsyncMode Then
+                outputID += 1
+                Dim id = outputID
+                context.Post(Sub(state) RaiseEvent OutputCompleteEvent(id), Nothing)
+            End If
         End If
         Return Answer(0)
     End Function
