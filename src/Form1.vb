@@ -51,7 +51,7 @@ Public Class Form1
     ''' </summary>
     ''' <param name="OutputID"></param>
     ''' <remarks></remarks>
-    Private Sub _IOPOSPOSPrinterEvents_OutputCompleteEventEventHandler(ByVal OutputID As Integer) Handles _printer.OutputCompleteEvent
+    Private Sub _printer_OutputCompleteEvent(ByVal OutputID As Integer) Handles _printer.OutputCompleteEvent
         MessageBox.Show("Complete printing " & OutputID, "OutputComplete")
     End Sub
 
@@ -61,7 +61,7 @@ Public Class Form1
     ''' </summary>
     ''' <param name="Data"></param>
     ''' <remarks></remarks>
-    Private Sub _IOPOSPOSPrinterEvents_StatusUpdateEventEventHandler(ByVal Data As Integer) Handles _printer.StatusUpdateEvent
+    Private Sub _printer_StatusUpdateEvent(ByVal Data As Integer) Handles _printer.StatusUpdateEvent
 
         Dim bEnable As Boolean
 
@@ -96,7 +96,7 @@ Public Class Form1
     ''' <param name="ErrorLocus"></param>
     ''' <param name="pErrorResponse"></param>
     ''' <remarks></remarks>
-    Private Sub _IOPOSPOSPrinterEvents_ErrorEventEventHandler(ByVal ResultCode As Integer, ByVal ResultCodeExtended As Integer, ByVal ErrorLocus As Integer, ByRef pErrorResponse As Integer) Handles _printer.ErrorEvent
+    Private Sub _printer_ErrorEvent(ByVal ResultCode As Integer, ByVal ResultCodeExtended As Integer, ByVal ErrorLocus As Integer, ByRef pErrorResponse As Integer) Handles _printer.ErrorEvent
         MessageBox.Show("Printer Error." & vbCrLf & vbCrLf & "ResultCode = " & ResultCode & vbCrLf & "ResultCodeExtended = " & ResultCodeExtended, "ErrorEvent")
     End Sub
 
