@@ -572,13 +572,10 @@ Public Class Form1
     ''' <remarks></remarks>
     Private Sub btnPrintNVLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrintNVLogo.Click
         Dim ESC As String = ChrW(27)
-        Dim strDateTime As String
-        strDateTime = System.DateTime.Now
-        Dim NULL As String = ChrW(28)
-        Dim FS As String = "p"
-        Dim P As String = ChrW(1)
-        ' 0 + Nothing evaluates to 0, so logoId holds the string "0".
-        Dim logoId As String = 0 + Nothing
+        Dim FS As String = ChrW(28)
+        Dim P As String = "p"
+        Dim logoNumber As String = ChrW(1)
+        Dim logoMode As String = "0"
 
         Try
 
@@ -586,7 +583,7 @@ Public Class Form1
             _printer.TransactionPrint(2, 11)
 
             'Print Header
-            _printer.PrintNormal(2, NULL + FS + P + logoId + vbCrLf)
+            _printer.PrintNormal(2, FS + P + logoNumber + logoMode + vbCrLf)
             _printer.PrintNormal(2, ESC & "|rATEL (123)-456-7890" & vbLf & vbLf & vbLf)
 
             'Print Message
