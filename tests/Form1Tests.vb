@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs of Form1, clicked as a user clicks them, on the POS.Devices stand-in: what came out is
+''' Form1's buttons, clicked as a user clicks them, on the POS.Devices stand-in: what came out is
 ''' read from the printer's paper file and the drawer's file in the current folder.
 ''' </summary>
 Public Class Form1Tests
@@ -88,7 +88,7 @@ Public Class Form1Tests
     Private Const OpenState As String = "btnAsynchronous btnCloseService btnOpenCashDrawer btnPrintBarcode btnPrintBitmap btnPrintNVLogo btnTransaction"
 
     <Fact>
-    Public Sub Job1And10_StartShowsTheMainWindowAndExitEndsTheProgram()
+    Public Sub StartShowsTheMainWindowAndExitEndsTheProgram()
         Dim seen As String = Nothing
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick,
@@ -106,13 +106,13 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job2_OpenServiceEnablesThePrintAndDrawerButtons()
+    Public Sub OpenServiceEnablesThePrintAndDrawerButtons()
         Assert.Empty(Click("btnOpenService"))
         Assert.Equal(OpenState, Enabled(form))
     End Sub
 
     <Fact>
-    Public Sub Job2_UnregisteredPrinterIsReportedAndTheDrawerLeftAlone()
+    Public Sub UnregisteredPrinterIsReportedAndTheDrawerLeftAlone()
         form.Controls("txtPrinterLDN").Text = "Unit9"
         Assert.Equal({"This device(POSPrinter:Unit9) has not been registered, or cannot use."}, Click("btnOpenService"))
         Assert.Equal(StartState, Enabled(form))
@@ -124,7 +124,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job3_CloseServiceReturnsToTheStartAndOpenWorksAgain()
+    Public Sub CloseServiceReturnsToTheStartAndOpenWorksAgain()
         Click("btnOpenService")
         Assert.Empty(Click("btnCloseService"))
         Assert.Equal(StartState, Enabled(form))
@@ -133,7 +133,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job4_TransactionPrintPrintsTheReceipt()
+    Public Sub TransactionPrintPrintsTheReceipt()
         Click("btnOpenService")
         Assert.Empty(Click("btnTransaction"))
         Dim receipt = Paper()
@@ -147,7 +147,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job5_PrintBarcodePrintsTheEightBarcodes()
+    Public Sub PrintBarcodePrintsTheEightBarcodes()
         Click("btnOpenService")
         Assert.Empty(Click("btnPrintBarcode"))
         Dim lines = Paper().Split(ChrW(10))
@@ -163,7 +163,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job6_AsynchronousPrintPrintsTheStoredBitmapReceiptAndBarcode()
+    Public Sub AsynchronousPrintPrintsTheStoredBitmapReceiptAndBarcode()
         Click("btnOpenService")
         Click("btnPrintBitmap", image)
         File.Delete("POSPrinter.Unit1.txt")
@@ -175,7 +175,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job7_PrintBitmapPrintsTheChosenImageThreeWays()
+    Public Sub PrintBitmapPrintsTheChosenImageThreeWays()
         Click("btnOpenService")
         Assert.Empty(Click("btnPrintBitmap", image))
         Assert.Equal("SetBitmap Method" & vbCrLf & "[bitmap 40x20 pixels]" & vbCrLf & "<1B>|fP" &
@@ -184,7 +184,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job7_CancelPrintsNothingAndAFileThatIsNoImageIsRefused()
+    Public Sub CancelPrintsNothingAndAFileThatIsNoImageIsRefused()
         Click("btnOpenService")
         Assert.Empty(Click("btnPrintBitmap"))
         Dim notAnImage = Path.Combine(Path.GetDirectoryName(image), "not an image.png")
@@ -194,7 +194,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job8_PrintNVLogoPrintsTheLogoCommandAndMessage()
+    Public Sub PrintNVLogoPrintsTheLogoCommandAndMessage()
         Click("btnOpenService")
         Assert.Empty(Click("btnPrintNVLogo"))
         Assert.Equal("<1C>p<01>0" & vbCrLf & "<1B>|rATEL (123)-456-7890" & vbLf & vbLf & vbLf &
@@ -202,7 +202,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job9_OpenCashDrawerWaitsUntilTheDrawerIsShutBeepingAfterFiveSeconds()
+    Public Sub OpenCashDrawerWaitsUntilTheDrawerIsShutBeepingAfterFiveSeconds()
         Click("btnOpenService")
         Dim drawer = Path.GetFullPath("CashDrawer.Unit1.open")
         Dim enabledWhileOpen As Boolean = True
@@ -228,7 +228,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job11_PaperEmptyStatusDisablesThePrintButtonsDrawerAndExit()
+    Public Sub PaperEmptyStatusDisablesThePrintButtonsDrawerAndExit()
         OpenPaperEmptyPrinter()
         Assert.Equal(OpenState, Enabled(form))
         Application.DoEvents()
@@ -236,7 +236,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job12_APrintThePrinterRefusesIsReportedAndPrintsNothing()
+    Public Sub APrintThePrinterRefusesIsReportedAndPrintsNothing()
         OpenPaperEmptyPrinter()
         Assert.Equal({"POS Printer can't use"}, Click("btnTransaction"))
         Assert.False(File.Exists("POSPrinter.Unit2.txt"))
